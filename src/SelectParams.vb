@@ -140,7 +140,9 @@ Public Class SelectParams
         ' strip off the last comma
         CS_company = CS_company.Substring(0, CS_company.Length - 2)
 
-        ' Hidden, not closed, so the form and its public fields stay readable.
+        ' Hidden, not closed, so the form and its public fields stay readable. The result ends ShowDialog with
+        ' the other forms enabled again, which Mono does only when a result is set.
+        Me.DialogResult = DialogResult.OK
         Me.Hide()
     End Sub
 

@@ -1,0 +1,16 @@
+CREATE TABLE CS_Alarm_Company (Alarm_Company_Id int, Alarm_Company_Code varchar(10), Description varchar(50), Inactive char(1));
+CREATE TABLE SS_Integration (Description varchar(50), Server_Name varchar(50), DatabaseName varchar(50), SQL_User varchar(50), SQL_Password varchar(50));
+CREATE TABLE Customer (Customer_Id int, Customer_Number varchar(20), Customer_Status varchar(20), Customer_Since datetime, Customer_Type varchar(20));
+CREATE TABLE Customer_Site (Customer_Site_Id int, Customer_Id int, Site_Name varchar(50), SiteLink varchar(20));
+CREATE TABLE Customer_System (Customer_System_Id int, Customer_Site_Id int, Alarm_Company_Id int, Alarm_Account varchar(20), SystemLink varchar(30));
+INSERT INTO CS_Alarm_Company VALUES (1, 'HOUSE', 'In-house', 'N');
+INSERT INTO CS_Alarm_Company VALUES (2, 'SEC', 'Secure Watch', 'N');
+INSERT INTO CS_Alarm_Company VALUES (4, 'GRD', 'Guardian Central', 'N');
+INSERT INTO CS_Alarm_Company VALUES (8, 'OFF', 'Off-line Monitoring', 'Y');
+INSERT INTO SS_Integration VALUES ('Manitou', 'MANITOUSRV', 'Manitou', 'sUser', 'sSecret');
+INSERT INTO Customer VALUES (1, 'S2001', 'Active', '2018-08-01', 'Commercial');
+INSERT INTO Customer VALUES (2, 'S2002', 'Active', '2022-03-01', 'Residential');
+INSERT INTO Customer_Site VALUES (1, 1, 'Quay Stores', 'D100');
+INSERT INTO Customer_Site VALUES (2, 2, 'Ash Flats', 'D200');
+INSERT INTO Customer_System VALUES (1, 1, 2, 'B100', 'T100-1');
+INSERT INTO Customer_System VALUES (2, 2, 4, 'B200', 'T200-1');
