@@ -135,6 +135,7 @@ Public Class JobTests
                      """Missing in SedonaOffice"",""S200"",""C200"",""I1"",""Maple House"",""Active"",""2020-06-16"","""",""RES"","""","""","""","""","""","""","""",""""" & Environment.NewLine,
                      File.ReadAllText(Path.Combine(folder, "report.csv")))
         Assert.Equal({"report.csv"}, Directory.GetFiles(folder).Select(AddressOf Path.GetFileName))
+        Directory.Delete(folder, True)
         Assert.EndsWith("Export started" & Environment.NewLine & "Export complete" & Environment.NewLine & "Export started" & Environment.NewLine, File.ReadAllText("Log.txt"))
     End Sub
 
