@@ -29,7 +29,7 @@ Public Class Main
         SelectParams.ShowDialog()
         sConnStr = SelectParams.ConnectionString
 
-        ' From here on, any error is logged, shown in a message box and closes the log writer.
+        ' From here on, any error is logged and shown in a message box; the log stays open for Export and Exit.
         On Error GoTo errorHandler
         ' CreateText overwrites Log.txt in the current directory on every run.
         sqlWriter = File.CreateText("Log.txt")
@@ -93,7 +93,7 @@ Public Class Main
                 ' server.database.dbo.object.
                 sSQL = sSQL.Replace("manitou..", "[" & sDataReader(1).ToString.Replace("]", "]]") & "].[" & sDataReader(2).ToString.Replace("]", "]]") & "].dbo.")
             End If
-            sSQL = sSQL.Replace("SedonaOffice.dbo.", dbname & ".dbo.")
+            sSQL = sSQL.Replace("SedonaOffice.dbo.", "[" & dbname.Replace("]", "]]") & "].dbo.")
             ' SQL.txt must contain these placeholder comments exactly, or the replacements
             ' silently do nothing.
             sSQL = sSQL.Replace("/*CS Select*/", "and y.Alarm_Company_Id in (" & sCS_company & ")")
@@ -129,23 +129,26 @@ Public Class Main
         If sDataReader.HasRows Then
             ' The designer columns are replaced only when rows come back.
             lsvOutput.Columns.Clear()
-            For nCol = 0 To sDataReader.VisibleFieldCount - 1
-                lsvOutput.Columns.Add(sDataReader.GetName(nCol).ToString)
-                ' Width is the header text width plus 10 pixels of padding.
-                lsvOutput.Columns(nCol).Width = Me.CreateGraphics().MeasureString(lsvOutput.Columns(nCol).Text, lsvOutput.Font).Width + 10
-            Next
+            Using g As Graphics = Me.CreateGraphics()
+                For nCol = 0 To sDataReader.VisibleFieldCount - 1
+                    lsvOutput.Columns.Add(sDataReader.GetName(nCol).ToString)
+                    ' Width is the header text width plus 10 pixels of padding.
+                    lsvOutput.Columns(nCol).Width = g.MeasureString(lsvOutput.Columns(nCol).Text, lsvOutput.Font).Width + 10
+                Next
+            End Using
             Do While sDataReader.Read
                 'Add the first item to the listview
-                lvwItem = lsvOutput.Items.Add(sDataReader(0))
+                lvwItem = lsvOutput.Items.Add(sDataReader(0).ToString)
                 'Add all the other subitems on to it.
                 For nCtr = 1 To sDataReader.VisibleFieldCount - 1
-                    lvwItem.SubItems.Add(sDataReader(nCtr))
+                    lvwItem.SubItems.Add(sDataReader(nCtr).ToString)
                 Next
             Loop
         End If
         sqlWriter.WriteLine("Data displayed")
 
         sDataReader.Close()
+        sConn.Close()
 
         Standby.Close()
         Exit Sub
@@ -154,8 +157,10 @@ errorHandler:
         sqlWriter.WriteLine(Err.Number.ToString)
         sqlWriter.WriteLine(Err.Description)
         sqlWriter.WriteLine(Err.Source)
+        Standby.Close()
         MsgBox(Err.Description)
-        sqlWriter.Close()
+        sqlWriter.Flush()
+        sConn.Close()
     End Sub
 
     Private Sub cmdExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExport.Click
@@ -173,22 +178,23 @@ errorHandler:
         saveFileDialog1.RestoreDirectory = True
 
         If saveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Dim exportWriter As StreamWriter = File.CreateText(saveFileDialog1.FileName)
-            exportWriter.Write(cQuote & lsvOutput.Columns(0).Text & cDelim)
-            For nCol = 1 To lsvOutput.Columns.Count - 2
-                exportWriter.Write(lsvOutput.Columns(nCol).Text & cDelim)
-            Next
-            exportWriter.WriteLine(lsvOutput.Columns(lsvOutput.Columns.Count - 1).Text & cQuote)
-            For nCtr = 0 To lsvOutput.Items.Count - 1
-                exportWriter.Write(cQuote & lsvOutput.Items(nCtr).Text & cDelim)
+            Using exportWriter As StreamWriter = File.CreateText(saveFileDialog1.FileName)
+                exportWriter.Write(cQuote & lsvOutput.Columns(0).Text.Replace(cQuote, cQuote & cQuote) & cDelim)
                 For nCol = 1 To lsvOutput.Columns.Count - 2
-                    exportWriter.Write(lsvOutput.Items(nCtr).SubItems(nCol).Text & cDelim)
+                    exportWriter.Write(lsvOutput.Columns(nCol).Text.Replace(cQuote, cQuote & cQuote) & cDelim)
                 Next
-                ' Every item must have a subitem for each column.
-                exportWriter.WriteLine(lsvOutput.Items(nCtr).SubItems(lsvOutput.Columns.Count - 1).Text & cQuote)
-            Next
-            sqlWriter.WriteLine("Export complete")
-            exportWriter.Close()
+                exportWriter.WriteLine(lsvOutput.Columns(lsvOutput.Columns.Count - 1).Text.Replace(cQuote, cQuote & cQuote) & cQuote)
+                For nCtr = 0 To lsvOutput.Items.Count - 1
+                    exportWriter.Write(cQuote & lsvOutput.Items(nCtr).Text.Replace(cQuote, cQuote & cQuote) & cDelim)
+                    For nCol = 1 To lsvOutput.Columns.Count - 2
+                        exportWriter.Write(lsvOutput.Items(nCtr).SubItems(nCol).Text.Replace(cQuote, cQuote & cQuote) & cDelim)
+                    Next
+                    ' Every item must have a subitem for each column.
+                    exportWriter.WriteLine(lsvOutput.Items(nCtr).SubItems(lsvOutput.Columns.Count - 1).Text.Replace(cQuote, cQuote & cQuote) & cQuote)
+                Next
+                sqlWriter.WriteLine("Export complete")
+                exportWriter.Close()
+            End Using
             MsgBox("Export complete")
         End If
     End Sub
@@ -196,5 +202,10 @@ errorHandler:
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
         sqlWriter.Close()
         Me.Close()
+    End Sub
+
+    Private Sub Main_FormClosed(ByVal sender As System.Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        ' Closing the window without Exit still writes out the rest of the log.
+        sqlWriter.Close()
     End Sub
 End Class

@@ -13,6 +13,8 @@ Public Class SelectParams
         MastConnStr = GetMaster()
         ' Fill the company list
         Fill_Company_List(MastConnStr)
+        ' With no companies there is nothing to select or open
+        If lstcompanies.Items.Count = 0 Then Exit Sub
         ' Default to first company
         lstcompanies.SelectedItem = lstcompanies.Items(0)
         ' Open that company
@@ -103,7 +105,8 @@ Public Class SelectParams
     ''' ticks.
     ''' </summary>
     Private Sub OpenCompany()
-        ' Open full connection string
+        ' Open full connection string, once a company is selected
+        If lstcompanies.SelectedItems.Count = 0 Then Exit Sub
         ConnectionString = lstcompanies.SelectedItems(0).Tag & ";Pooling=False;"
         Fill_CS_Company_List(ConnectionString)
     End Sub

@@ -46,6 +46,26 @@ Public Class JobTests
                     Assert.Equal({"CMS - Central Monitoring Services", "RAP - Rapid Response"}, Texts(dialog.lsvCompanies))
                     Return Choose(0, {0}, False)(f)
                 End Function)
+
+        ' With no companies in the master the dialog opens with empty lists, and a click on the list opens nothing.
+        Using master As New SqlClient.SqlConnection("Data Source=localhost;Initial Catalog=QualelixMaster;User ID=QualelixUser;Pwd=YOUR_PASSWORD;Pooling=False")
+            master.Open()
+            Call New SqlClient.SqlCommand("delete from Company", master).ExecuteNonQuery()
+            Try
+                RunMain(AddressOf ExitMain,
+                        Function(f)
+                            Dim dialog As SelectParams = f
+                            Assert.Empty(dialog.lstcompanies.Items)
+                            Raise(dialog.lstcompanies, "OnClick")
+                            Assert.Empty(dialog.lsvCompanies.Items)
+                            dialog.Close()
+                            Return True
+                        End Function,
+                        AddressOf ClickOK)
+            Finally
+                Call New SqlClient.SqlCommand("drop table Company; " & File.ReadAllText(Path.Combine("seed", "QualelixMaster.sql")), master).ExecuteNonQuery()
+            End Try
+        End Using
     End Sub
 
     <Fact>
@@ -93,7 +113,7 @@ Public Class JobTests
         Assert.Contains("Manitou connection: Manitou, localhost, Manitou, mUser, ********", log)
         Assert.DoesNotContain("mSecret", log)
         Assert.Contains("from [Manitou].dbo.Account a", log)
-        Assert.Contains("join Northwind.dbo.CS_Alarm_Company y", log)
+        Assert.Contains("join [Northwind].dbo.CS_Alarm_Company y", log)
         Assert.Contains("on s.SystemLink = m.SERIALNO + '-' + m.COMMSNO", log)
         Assert.Contains("where m.TXID is null or s.Alarm_Account is null", log)
 
@@ -111,9 +131,14 @@ Public Class JobTests
         Assert.Empty(Report(Choose(2, {0}, False)))
         Assert.Contains("No integration record found" & Environment.NewLine & Environment.NewLine & "Query executed" & Environment.NewLine & "Data displayed", File.ReadAllText("Log.txt"))
 
-        ' Westbrook's Manitou record names a database that isn't there.
-        Report(Choose(3, {0}, False), AddressOf ClickOK)
+        ' Westbrook's Manitou record names a database that isn't there; Export still logs after the error.
+        RunMain(Sub(main)
+                    main.cmdExport.PerformClick()
+                    main.cmdExit.PerformClick()
+                End Sub,
+                Choose(3, {0}, False), AddressOf ClickOK, Function(f) Press(f, "Cancel", "cancelled.csv"))
         Assert.Contains("no such table: ManitouArchive.Account", File.ReadAllText("Log.txt"))
+        Assert.EndsWith("Export started" & Environment.NewLine, File.ReadAllText("Log.txt"))
     End Sub
 
     <Fact>
