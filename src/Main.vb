@@ -4,7 +4,6 @@ Imports System.IO
 Public Class Main
 
     Dim sConnStr As String = ""
-    Dim smConnStr As String = ""
     Dim sSQL As String
     Dim sqlWriter As StreamWriter
 
@@ -15,11 +14,10 @@ Public Class Main
         Dim stringEndPosition As Integer
         Dim semicolonPosition As Integer
         Dim smComm As New SqlCommand
-        Dim smConn As New SqlConnection
         Dim sComm As New SqlCommand
         Dim sConn As New SqlConnection
         Dim sDataReader As SqlDataReader
-        Dim lvwItem As New ListViewItem
+        Dim lvwItem As ListViewItem
         Dim nCtr As Integer
         Dim nCol As Integer
 
@@ -76,10 +74,8 @@ Public Class Main
 
             'Read the SQL query from the SQL.txt file
             'To change the query open the txt file and change it in there
-            sSQL = ""
             Using reader As StreamReader = New StreamReader("SQL.txt")
-                Dim line As String = reader.ReadToEnd
-                sSQL = sSQL & line
+                sSQL = reader.ReadToEnd
             End Using
 
             'Change the database names to query the correct database
@@ -131,7 +127,7 @@ Public Class Main
             lsvOutput.Columns.Clear()
             Using g As Graphics = Me.CreateGraphics()
                 For nCol = 0 To sDataReader.VisibleFieldCount - 1
-                    lsvOutput.Columns.Add(sDataReader.GetName(nCol).ToString)
+                    lsvOutput.Columns.Add(sDataReader.GetName(nCol))
                     ' Width is the header text width plus 10 pixels of padding.
                     lsvOutput.Columns(nCol).Width = g.MeasureString(lsvOutput.Columns(nCol).Text, lsvOutput.Font).Width + 10
                 Next
@@ -193,7 +189,6 @@ errorHandler:
                     exportWriter.WriteLine(lsvOutput.Items(nCtr).SubItems(lsvOutput.Columns.Count - 1).Text.Replace(cQuote, cQuote & cQuote) & cQuote)
                 Next
                 sqlWriter.WriteLine("Export complete")
-                exportWriter.Close()
             End Using
             MsgBox("Export complete")
         End If
