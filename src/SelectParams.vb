@@ -25,11 +25,9 @@ Public Class SelectParams
     End Sub
 
     Private Function GetMaster() As String
-        Dim Result As String = ""
         Dim mServer As String
         mServer = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Qualelix Development Company\Client", "ServerName", Nothing)
-        Result = "Data Source=" + mServer + ";Initial Catalog=QualelixMaster;User ID=QualelixUser;Pwd=YOUR_PASSWORD"
-        Return Result
+        Return "Data Source=" + mServer + ";Initial Catalog=QualelixMaster;User ID=QualelixUser;Pwd=YOUR_PASSWORD"
     End Function
 
     Private Sub Fill_Company_List(MasterConn As String)
@@ -37,7 +35,7 @@ Public Class SelectParams
         '                   Fill Company Dialog on Start Up
         '********************************************************************************************************
 
-        Dim sel_company, server_computer As String
+        Dim sel_company, company_connection As String
         sel_company = "select " & vbCrLf
         sel_company &= "CompanyName," & vbCrLf
         sel_company &= "ComputerName," & vbCrLf
@@ -54,8 +52,8 @@ Public Class SelectParams
             Do While reader1.Read
                 ' Each row becomes a connection for that company, with ComputerName as the server
                 ' and DataSource as the catalog.
-                server_computer = "Data Source=" & reader1(1) & ";Initial Catalog=" & reader1(2) & ";User ID=QualelixUser;Pwd=YOUR_PASSWORD"
-                lstcompanies.Items.Add(New CompTag(reader1(0), server_computer))
+                company_connection = "Data Source=" & reader1(1) & ";Initial Catalog=" & reader1(2) & ";User ID=QualelixUser;Pwd=YOUR_PASSWORD"
+                lstcompanies.Items.Add(New CompTag(reader1(0), company_connection))
             Loop
         End Using
     End Sub
@@ -65,7 +63,7 @@ Public Class SelectParams
         '                   Fill Company Dialog for Monitoring Companies
         '****************************************************************************************************
 
-        ' Get rid of anythingg currently in the listview
+        ' Get rid of anything currently in the listview
         lsvCompanies.Items.Clear()
         ' Columns are cleared too, so reloading on each company change doesn't stack extra
         ' columns.
@@ -116,8 +114,8 @@ Public Class SelectParams
         OpenCompany()
     End Sub
 
-    Private Sub lsvcompanies_DoubleClick(sender As Object, e As EventArgs) Handles lsvCompanies.DoubleClick
-        ' When the selected company is changed open it
+    Private Sub lsvCompanies_DoubleClick(sender As Object, e As EventArgs) Handles lsvCompanies.DoubleClick
+        ' Reload the selected company's monitoring companies
         OpenCompany()
     End Sub
 
