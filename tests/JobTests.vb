@@ -4,7 +4,7 @@ Imports System.Threading
 Imports WindowsApplication1
 
 ''' <summary>
-''' The program's jobs (../shared/JOBS.md), run through Main and SelectParams as the program joins them,
+''' The program's jobs, run through Main and SelectParams as the program joins them,
 ''' against the SQL Server stand-in, which these tests start in their own process.
 ''' </summary>
 Public Class JobTests
